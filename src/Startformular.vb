@@ -1,0 +1,144 @@
+Public Class Startformular
+
+    Private bin As String = file_functions.path() & "bin\"
+    Private qpdf As String = bin & "qpdf.exe "
+    Private Const CITE As String = """"
+    Private intTotalPagsize As Integer = -1
+
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        Dim dlgFileOpen As New OpenFileDialog
+        dlgFileOpen.Filter = "PDF-Dokument |*.pdf"
+        dlgFileOpen.Title = "Bitte wählen Sie ein PDF Dokument aus"
+        If dlgFileOpen.ShowDialog() = DialogResult.OK Then
+            fReorderPDFFile(dlgFileOpen.FileName)
+        End If
+    End Sub
+
+    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Dim debugFile As String = file_functions.path() & "debug.txt"
+        If System.IO.File.Exists(debugFile) Then
+            ' Debug mode is switched on only by the presence of debug.txt in the program path.
+            gDebug = True
+            writeLog(DateTime.Now & " -------------------------------------------------")
+            Process.Start(tmp_folder)
+        End If
+    End Sub
+
+    Private Sub Startformular_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+        fKill(System.IO.Path.GetTempPath & "mirarel_logfile.txt")
+    End Sub
+
+    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
+        Label4.Text = Date.Now.ToString()
+    End Sub
+
+    Sub setInfoLabel(strText As String, Optional bolError As Boolean = False)
+        If bolError Then
+            Label4.ForeColor = Color.Red
+            ' On an error the spinner is hidden because processing has stopped.
+            PictureBox2.Visible = False
+        Else
+            Label4.ForeColor = Color.Black
+        End If
+        Label4.Text = strText
+    End Sub
+
+    ''' <summary>
+    ''' Returns True only after the output is written and opened. Every abort returns False.
+    ''' </summary>
+    Public Function fReorderPDFFile(ByVal strInputFile As String)
+        Dim intPages, intPagesToSort, intError As Integer
+        Dim strOrderedPDFFile, strOutOfOrderPDFFile, strPassword As String
+        strPassword = ""
+        intPages = -1
+        fReorderPDFFile = False
+        Call setInfoLabel("")
+
+        ' Rejects names not ending in lowercase ".pdf", names without "4 Seiten", and names
+        ' containing "Duplexdruck", so a file produced by this tool cannot be reordered a second
+        ' time.
+        If Len(Nz(strInputFile, "")) = 0 Or Right(Nz(strInputFile, ""), 4) <> ".pdf" Or InStr(strInputFile, "Duplexdruck") > 0 Or InStr(strInputFile, "4 Seiten") = 0 Then
+            MsgBox("Keine gültige PDF-Datei, kein 4-Seitiges Dokument oder bereits für den Duplexdruck optimiert!")
+            Call setInfoLabel("Abbruch, ungültige Datei!", True)
+            Exit Function
+        End If
+
+        strPassword = InputBox("Wenn Sie ein Dokumentenpasswort vergeben haben, geben Sie es im Eingabefeld ein." & vbNewLine & "Falls nicht, lassen Sie das Eingabfeld leer und klicken Sie OK oder Abbrechen!" & vbNewLine & vbNewLine & "Datei:" & vbNewLine & IO.Path.GetFileNameWithoutExtension(strInputFile), "Dokumentenpasswort eingeben", "")
+
+        ' Later steps read this copy rather than the input file.
+        strOutOfOrderPDFFile = strInputFile & "_reorder_tmp"
+
+        PictureBox2.Visible = True
+
+        ' Cancel and an empty entry both give "", so the file is copied without decryption.
+        If strPassword <> "" Then
+            Call setInfoLabel("Datei wird entschlüsselt...")
+            ' Lets the label repaint before decryption blocks the UI thread.
+            Application.DoEvents()
+            If fDecryptFile(strInputFile, strOutOfOrderPDFFile, strPassword) = False Then
+                Call setInfoLabel("Fehler beim Entschlüssseln des PDF-Dokumentes." & vbNewLine & "Haben Sie das korrekte Dokumentenpasswort eingetragen?", True)
+                Exit Function
+            End If
+        Else
+            Call fileCopy(strInputFile, strOutOfOrderPDFFile)
+        End If
+
+        Call setInfoLabel("Seitenzahl wird ermittelt...")
+        intPages = extractPageNumber(strOutOfOrderPDFFile, intError)
+
+        If intPages = -1 Then
+            Call setInfoLabel("Beim Analysieren des Dokumentes ist ein Fehler aufgetreten." & vbNewLine & "Haben Sie das korrekte Dokumentenpasswort eingetragen?", True)
+            Exit Function
+        Else
+            Call setInfoLabel("Seitenzahl: " & intPages)
+        End If
+
+        ' Pages reported in intError are left out of the sort. For example, 13 pages with intError
+        ' 1 leaves 12 to sort, which passes the Mod 4 test.
+        intPagesToSort = intPages - intError
+
+        If (intPagesToSort Mod 4) > 0 Then
+            Call setInfoLabel("Die Seitenzahl muss durch 4 teilbar sein, die Seitenzahl in diesem Dokument beträgt " & intPagesToSort, True)
+            Exit Function
+        End If
+
+        ' The "Duplexdruck" prefix is what makes the name check above reject this output if it is
+        ' chosen again.
+        strOrderedPDFFile = IO.Path.GetDirectoryName(strInputFile) & "\Duplexdruck optimiert - " & IO.Path.GetFileName(strInputFile)
+        Dim strSortierungsCode As String = getDuplexOrderString(intError, 4, intPages)
+
+        Call setInfoLabel("Seiten werden neu angeordnet - " & intPagesToSort & " Seite(n)")
+
+        If fReorderFile(strOutOfOrderPDFFile, strOrderedPDFFile, strSortierungsCode) Then
+            Call fKill(strOutOfOrderPDFFile)
+
+            ' Re-encryption only happens when a password was entered and CheckBox1 is ticked.
+            If Len(Nz(strPassword, "")) > 0 And CheckBox1.Checked Then
+                Call setInfoLabel("Die Datei wird erneut verschlüsselt")
+                ' Encryption writes to a separate file because the reordered file is its source.
+                ' The temp file is deleted only if copying it back succeeds.
+                Dim strOrderedPDFFileTmp As String = strOrderedPDFFile & "_tmp"
+
+                If fEncryptFile(strOrderedPDFFile, strOrderedPDFFileTmp, strPassword) Then
+                    If fileCopy(strOrderedPDFFileTmp, strOrderedPDFFile) Then Call fKill(strOrderedPDFFileTmp)
+                Else
+                    Call setInfoLabel("Beim finalen Verschlüsseln ist ein Problem aufgetreten!", True)
+                    Exit Function
+                End If
+            End If
+        Else
+            Call setInfoLabel("Es ist ein Fehler beim Umsortieren aufgetreten", True)
+            Exit Function
+        End If
+
+        Call fKill(strOutOfOrderPDFFile)
+        Call setInfoLabel("Fertig!", False)
+        PictureBox2.Visible = False
+
+        Process.Start(strOrderedPDFFile)
+
+        fReorderPDFFile = True
+
+    End Function
+
+End Class
