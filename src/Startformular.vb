@@ -57,7 +57,7 @@ Public Class Startformular
         ' Rejects names not ending in lowercase ".pdf", names without "4 Seiten", and names
         ' containing "Duplexdruck", so a file produced by this tool cannot be reordered a second
         ' time.
-        If Len(Nz(strInputFile, "")) = 0 Or Right(Nz(strInputFile, ""), 4) <> ".pdf" Or InStr(strInputFile, "Duplexdruck") > 0 Or InStr(strInputFile, "4 Seiten") = 0 Then
+        If Len(Nz(strInputFile, "")) = 0 Or Strings.Right(Nz(strInputFile, ""), 4) <> ".pdf" Or InStr(strInputFile, "Duplexdruck") > 0 Or InStr(strInputFile, "4 Seiten") = 0 Then
             MsgBox("Keine gültige PDF-Datei, kein 4-Seitiges Dokument oder bereits für den Duplexdruck optimiert!")
             Call setInfoLabel("Abbruch, ungültige Datei!", True)
             Exit Function
@@ -104,7 +104,7 @@ Public Class Startformular
 
         ' The "Duplexdruck" prefix is what makes the name check above reject this output if it is
         ' chosen again.
-        strOrderedPDFFile = IO.Path.GetDirectoryName(strInputFile) & "\Duplexdruck optimiert - " & IO.Path.GetFileName(strInputFile)
+        strOrderedPDFFile = IO.Path.Combine(IO.Path.GetDirectoryName(strInputFile), "Duplexdruck optimiert - " & IO.Path.GetFileName(strInputFile))
         Dim strSortierungsCode As String = getDuplexOrderString(intError, 4, intPages)
 
         Call setInfoLabel("Seiten werden neu angeordnet - " & intPagesToSort & " Seite(n)")
@@ -135,10 +135,88 @@ Public Class Startformular
         Call setInfoLabel("Fertig!", False)
         PictureBox2.Visible = False
 
-        Process.Start(strOrderedPDFFile)
+        Try
+            Process.Start(strOrderedPDFFile)
+        Catch ex As System.ComponentModel.Win32Exception
+            ' Mono 6.8 does not hand a document on to the desktop's opener itself.
+            Process.Start("xdg-open", CITE & strOrderedPDFFile & CITE)
+        End Try
 
         fReorderPDFFile = True
 
+    End Function
+
+    ''' <summary>
+    ''' Runs qpdf hidden and waits for it; command line and answer go to the log. Exit code 2 is an
+    ''' error, 3 means warnings only.
+    ''' </summary>
+    Private Function fRunQpdf(ByVal strArguments As String, Optional ByRef strOutput As String = "") As Boolean
+        Dim psiQpdf As New ProcessStartInfo(Trim(qpdf), strArguments)
+        psiQpdf.UseShellExecute = False
+        psiQpdf.CreateNoWindow = True
+        psiQpdf.WindowStyle = ProcessWindowStyle.Hidden
+        psiQpdf.RedirectStandardOutput = True
+        psiQpdf.RedirectStandardError = True
+        Using prcQpdf As Process = Process.Start(psiQpdf)
+            strOutput = prcQpdf.StandardOutput.ReadToEnd()
+            Dim strErrors As String = prcQpdf.StandardError.ReadToEnd()
+            prcQpdf.WaitForExit()
+            Call writeLog(qpdf & strArguments & vbNewLine & strOutput & strErrors)
+            fRunQpdf = (prcQpdf.ExitCode <> 2)
+        End Using
+    End Function
+
+    Function fDecryptFile(ByVal strInputFile As String, ByVal strOutputFile As String, ByVal strPassword As String) As Boolean
+        fDecryptFile = fRunQpdf("--password=" & CITE & strPassword & CITE & " --decrypt " & CITE & strInputFile & CITE & " " & CITE & strOutputFile & CITE)
+    End Function
+
+    Function fEncryptFile(ByVal strInputFile As String, ByVal strOutputFile As String, ByVal strPassword As String) As Boolean
+        fEncryptFile = fRunQpdf("--encrypt " & CITE & strPassword & CITE & " " & CITE & strPassword & CITE & " 256 -- " & CITE & strInputFile & CITE & " " & CITE & strOutputFile & CITE)
+    End Function
+
+    ''' <summary>
+    ''' Returns the page count, or -1 where qpdf cannot read the file. intError gives the blank pages
+    ''' (no content stream) at the end of the document.
+    ''' </summary>
+    Function extractPageNumber(ByVal strInputFile As String, ByRef intError As Integer) As Integer
+        Dim strPages As String = ""
+        intError = 0
+        intTotalPagsize = -1
+        If fRunQpdf("--show-pages " & CITE & strInputFile & CITE, strPages) = False Then Return intTotalPagsize
+
+        ' Each page is listed as "page N: ..." and followed by its content streams, if it has any.
+        intTotalPagsize = 0
+        For Each strLine As String In Split(strPages.Replace(vbCr, ""), vbLf)
+            If strLine.StartsWith("page ") Then
+                intTotalPagsize = intTotalPagsize + 1
+                intError = intError + 1
+            ElseIf strLine.StartsWith("    ") Then
+                intError = 0
+            End If
+        Next
+        Return intTotalPagsize
+    End Function
+
+    ''' <summary>
+    ''' Lists the pages in booklet order, block by block (for a block of 4: 4,1,2,3), then the
+    ''' intError pages at the end in their own order.
+    ''' </summary>
+    Function getDuplexOrderString(ByVal intError As Integer, ByVal intBlock As Integer, ByVal intPages As Integer) As String
+        Dim lstPages As New List(Of Integer)
+        For intStart As Integer = 1 To intPages - intError Step intBlock
+            lstPages.Add(intStart + intBlock - 1)
+            For intPage As Integer = intStart To intStart + intBlock - 2
+                lstPages.Add(intPage)
+            Next
+        Next
+        For intPage As Integer = intPages - intError + 1 To intPages
+            lstPages.Add(intPage)
+        Next
+        Return String.Join(",", lstPages)
+    End Function
+
+    Function fReorderFile(ByVal strInputFile As String, ByVal strOutputFile As String, ByVal strCode As String) As Boolean
+        fReorderFile = fRunQpdf(CITE & strInputFile & CITE & " --pages " & CITE & strInputFile & CITE & " " & strCode & " -- " & CITE & strOutputFile & CITE)
     End Function
 
 End Class
