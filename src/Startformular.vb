@@ -20,7 +20,7 @@ Public Class Startformular
             ' Debug mode is switched on only by the presence of debug.txt in the program path.
             gDebug = True
             writeLog(DateTime.Now & " -------------------------------------------------")
-            Process.Start(tmp_folder)
+            Call openFile(tmp_folder)
         End If
     End Sub
 
@@ -135,12 +135,7 @@ Public Class Startformular
         Call setInfoLabel("Fertig!", False)
         PictureBox2.Visible = False
 
-        Try
-            Process.Start(strOrderedPDFFile)
-        Catch ex As System.ComponentModel.Win32Exception
-            ' Mono 6.8 does not hand a document on to the desktop's opener itself.
-            Process.Start("xdg-open", CITE & strOrderedPDFFile & CITE)
-        End Try
+        Call openFile(strOrderedPDFFile)
 
         fReorderPDFFile = True
 

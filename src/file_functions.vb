@@ -34,6 +34,17 @@ Module file_functions
     End Function
 
     ''' <summary>
+    ''' Opens a file or folder with the desktop's opener. Mono 6.8 does not hand it on to xdg-open itself.
+    ''' </summary>
+    Public Sub openFile(ByVal strFile As String)
+        Try
+            Process.Start(strFile)
+        Catch ex As System.ComponentModel.Win32Exception
+            Process.Start("xdg-open", """" & strFile & """")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Appends a line to the log file in the temp folder while debug mode is on.
     ''' </summary>
     Public Sub writeLog(ByVal strText As String)
