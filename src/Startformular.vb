@@ -88,6 +88,7 @@ Public Class Startformular
 
         If intPages = -1 Then
             Call setInfoLabel("Beim Analysieren des Dokumentes ist ein Fehler aufgetreten." & vbNewLine & "Haben Sie das korrekte Dokumentenpasswort eingetragen?", True)
+            Call fKill(strOutOfOrderPDFFile)
             Exit Function
         Else
             Call setInfoLabel("Seitenzahl: " & intPages)
@@ -99,6 +100,7 @@ Public Class Startformular
 
         If (intPagesToSort Mod 4) > 0 Then
             Call setInfoLabel("Die Seitenzahl muss durch 4 teilbar sein, die Seitenzahl in diesem Dokument beträgt " & intPagesToSort, True)
+            Call fKill(strOutOfOrderPDFFile)
             Exit Function
         End If
 
@@ -128,6 +130,7 @@ Public Class Startformular
             End If
         Else
             Call setInfoLabel("Es ist ein Fehler beim Umsortieren aufgetreten", True)
+            Call fKill(strOutOfOrderPDFFile)
             Exit Function
         End If
 

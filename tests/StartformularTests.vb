@@ -73,6 +73,43 @@ Public Class StartformularTests
         Assert.Equal("1,2,3,4", pageOrder(strDecrypted))
     End Sub
 
+    ''' <summary>
+    ''' Enters strPassword in the password dialog as soon as it opens.
+    ''' </summary>
+    Private Shared Sub answerPassword(strPassword As String)
+        Dim tmrAnswer As New Timer With {.Interval = 200}
+        AddHandler tmrAnswer.Tick, Sub()
+                                       For Each frmOpen As Form In Application.OpenForms
+                                           If frmOpen.Text = "Dokumentenpasswort eingeben" Then
+                                               tmrAnswer.Stop()
+                                               For Each txtBox As TextBox In frmOpen.Controls.OfType(Of TextBox)()
+                                                   txtBox.Text = strPassword
+                                               Next
+                                               frmOpen.AcceptButton.PerformClick()
+                                               Exit For
+                                           End If
+                                       Next
+                                   End Sub
+        tmrAnswer.Start()
+    End Sub
+
+    <Theory>
+    <InlineData(6, False)>
+    <InlineData(4, True)>
+    Public Sub LeavesNoDecryptedCopyWhenItStopsAtThePageCountOrTheReordering(intPages As Integer, bolOutputBlocked As Boolean)
+        Dim frm As New Startformular
+        Dim strPlain As String = makePdf("Abbruch.pdf", intPages)
+        Dim strInput As String = IO.Path.Combine(strFolder, "Abbruch " & intPages & " 4 Seiten.pdf")
+        Dim strOutput As String = IO.Path.Combine(strFolder, "Duplexdruck optimiert - " & IO.Path.GetFileName(strInput))
+        Assert.True(frm.fEncryptFile(strPlain, strInput, "pw"))
+        ' A folder under the output's name makes the reordering fail.
+        If bolOutputBlocked Then IO.Directory.CreateDirectory(strOutput)
+
+        answerPassword("pw")
+        Assert.False(frm.fReorderPDFFile(strInput))
+        Assert.False(IO.File.Exists(strInput & "_reorder_tmp"))
+    End Sub
+
     <Fact>
     Public Sub CountsNoPagesInAFileThatIsNoPdf()
         Dim strFile As String = IO.Path.Combine(strFolder, "Notiz 4 Seiten.pdf")
