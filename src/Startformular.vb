@@ -80,7 +80,10 @@ Public Class Startformular
                 Exit Function
             End If
         Else
-            Call fileCopy(strInputFile, strOutOfOrderPDFFile)
+            If fileCopy(strInputFile, strOutOfOrderPDFFile) = False Then
+                Call setInfoLabel("Fehler beim Kopieren des PDF-Dokumentes.", True)
+                Exit Function
+            End If
         End If
 
         Call setInfoLabel("Seitenzahl wird ermittelt...")
@@ -121,8 +124,8 @@ Public Class Startformular
                 ' The temp file is deleted only if copying it back succeeds.
                 Dim strOrderedPDFFileTmp As String = strOrderedPDFFile & "_tmp"
 
-                If fEncryptFile(strOrderedPDFFile, strOrderedPDFFileTmp, strPassword) Then
-                    If fileCopy(strOrderedPDFFileTmp, strOrderedPDFFile) Then Call fKill(strOrderedPDFFileTmp)
+                If fEncryptFile(strOrderedPDFFile, strOrderedPDFFileTmp, strPassword) AndAlso fileCopy(strOrderedPDFFileTmp, strOrderedPDFFile) Then
+                    Call fKill(strOrderedPDFFileTmp)
                 Else
                     Call setInfoLabel("Beim finalen Verschlüsseln ist ein Problem aufgetreten!", True)
                     Exit Function
