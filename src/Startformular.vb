@@ -155,12 +155,13 @@ Public Class Startformular
         Dim psiQpdf As New ProcessStartInfo(Trim(qpdf), strArguments)
         psiQpdf.UseShellExecute = False
         psiQpdf.CreateNoWindow = True
-        psiQpdf.WindowStyle = ProcessWindowStyle.Hidden
         psiQpdf.RedirectStandardOutput = True
         psiQpdf.RedirectStandardError = True
         Using prcQpdf As Process = Process.Start(psiQpdf)
+            ' Both pipes are read at once, so that a long warning list cannot block qpdf.
+            Dim tskErrors As Task(Of String) = prcQpdf.StandardError.ReadToEndAsync()
             strOutput = prcQpdf.StandardOutput.ReadToEnd()
-            Dim strErrors As String = prcQpdf.StandardError.ReadToEnd()
+            Dim strErrors As String = tskErrors.Result
             prcQpdf.WaitForExit()
             Call writeLog(qpdf & strArguments & vbNewLine & strOutput & strErrors)
             fRunQpdf = (prcQpdf.ExitCode <> 2)
