@@ -14,7 +14,7 @@ Public Class Startformular
         End If
     End Sub
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Startformular_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim debugFile As String = file_functions.path() & "debug.txt"
         If System.IO.File.Exists(debugFile) Then
             ' Debug mode is switched on only by the presence of debug.txt in the program path.
