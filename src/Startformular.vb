@@ -3,7 +3,7 @@ Public Class Startformular
     Private bin As String = file_functions.path() & "bin\"
     Private qpdf As String = bin & "qpdf.exe "
     Private Const CITE As String = """"
-    Private intTotalPagsize As Integer = -1
+    Private intTotalPages As Integer = -1
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Dim dlgFileOpen As New OpenFileDialog
@@ -183,20 +183,20 @@ Public Class Startformular
     Function extractPageNumber(ByVal strInputFile As String, ByRef intError As Integer) As Integer
         Dim strPages As String = ""
         intError = 0
-        intTotalPagsize = -1
-        If fRunQpdf("--show-pages " & CITE & strInputFile & CITE, strPages) = False Then Return intTotalPagsize
+        intTotalPages = -1
+        If fRunQpdf("--show-pages " & CITE & strInputFile & CITE, strPages) = False Then Return intTotalPages
 
         ' Each page is listed as "page N: ..." and followed by its content streams, if it has any.
-        intTotalPagsize = 0
+        intTotalPages = 0
         For Each strLine As String In Split(strPages.Replace(vbCr, ""), vbLf)
             If strLine.StartsWith("page ") Then
-                intTotalPagsize = intTotalPagsize + 1
+                intTotalPages = intTotalPages + 1
                 intError = intError + 1
             ElseIf strLine.StartsWith("    ") Then
                 intError = 0
             End If
         Next
-        Return intTotalPagsize
+        Return intTotalPages
     End Function
 
     ''' <summary>
